@@ -36,7 +36,7 @@ Partial Class login
         If UserID = "user" And Password = "CHANGE_ME_PASSWORD" Then
             'Check if user IP is blocked
             If Not IsBlockedIP() Then
-                FormsAuthentication.RedirectFromLoginPage(Login1.UserName, False)
+                FormsAuthentication.RedirectFromLoginPage(UserID, False)
             End If
         End If
 

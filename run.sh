@@ -1,9 +1,16 @@
 #!/bin/sh
-# Builds src/, then (re)starts the site: fastcgi-mono-server4 serving src/ behind nginx on http://127.0.0.1:8080/.
+# Builds src/, starts PostgreSQL (creating the database when it is missing), then (re)starts the site: fastcgi-mono-server4 serving src/ behind nginx on http://127.0.0.1:8080/.
 set -e
 cd "$(dirname "$0")"
 root=$(pwd)
 dotnet build src/App.vbproj -nologo -v q
+service postgresql start
+sql() { (cd / && runuser -u postgres -- psql -qtAc "$1"); }
+[ "$(sql "SELECT 1 FROM pg_roles WHERE rolname = 'sites'")" = 1 ] || sql "CREATE USER sites PASSWORD 'sites'"
+if [ "$(sql "SELECT 1 FROM pg_database WHERE datname = 'sites'")" != 1 ]; then
+    sql "CREATE DATABASE sites OWNER sites"
+    PGPASSWORD=sites psql -q -h 127.0.0.1 -U sites -d sites -f src/App_Data/schema.sql
+fi
 mkdir -p .run
 for p in .run/mono.pid .run/nginx.pid; do
     [ -f $p ] && kill "$(cat $p)" 2>/dev/null && sleep 1

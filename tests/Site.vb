@@ -17,12 +17,13 @@ Public Module Site
         Return New NetworkStream(socket, True)
     End Function
 
-    ' What a browser would post from the page's form: hidden, text and password inputs, and checked check boxes.
+    ' What a browser would post from the page's form: hidden, text and password inputs, and checked check boxes, not disabled.
     Public Function FormFields(html As String) As Dictionary(Of String, String)
         Dim fields As New Dictionary(Of String, String)
         For Each input As Match In Regex.Matches(html, "<input [^>]*>")
             Dim type = Attribute(input.Value, "type"), name = Attribute(input.Value, "name")
-            If name Is Nothing OrElse type = "submit" OrElse (type = "checkbox" AndAlso Not input.Value.Contains("checked")) Then Continue For
+            If name Is Nothing OrElse type = "submit" OrElse input.Value.Contains("disabled") OrElse
+                (type = "checkbox" AndAlso Not input.Value.Contains("checked")) Then Continue For
             fields(name) = If(type = "checkbox", "on", If(Attribute(input.Value, "value"), ""))
         Next
         Return fields
@@ -33,11 +34,11 @@ Public Module Site
         Return If(found.Success, WebUtility.HtmlDecode(found.Groups(1).Value), Nothing)
     End Function
 
-    ' Posts the form of html, read from page, back with the given fields changed.
+    ' Posts the form of html, read from page, back with the given fields changed (removed where the value is Nothing).
     Public Function PostBack(client As HttpClient, page As String, html As String, changes As IDictionary(Of String, String)) As Task(Of HttpResponseMessage)
         Dim fields = FormFields(html)
         For Each change In changes
-            fields(change.Key) = change.Value
+            If change.Value Is Nothing Then fields.Remove(change.Key) Else fields(change.Key) = change.Value
         Next
         Return client.PostAsync(page, New FormUrlEncodedContent(fields))
     End Function

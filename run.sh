@@ -1,5 +1,6 @@
 #!/bin/sh
-# Builds src/, starts PostgreSQL (creating the database when it is missing), then (re)starts the site: fastcgi-mono-server4 serving src/ behind nginx on http://127.0.0.1:8080/.
+# Builds src/, starts PostgreSQL (creating the database when it is missing), then (re)starts the site:
+# fastcgi-mono-server4 serving src/ behind nginx on http://127.0.0.1:8080/.
 set -e
 cd "$(dirname "$0")"
 root=$(pwd)

@@ -33,7 +33,7 @@ Partial Class login
         Dim Password As String
         Password = Context.Request.QueryString("Password")
 
-        If UserID = "user" And Password = "CHANGE_ME_PASSWORD" Then
+        If FormsAuthentication.Authenticate(UserID, Password) Then
             'Check if user IP is blocked
             If Not IsBlockedIP() Then
                 FormsAuthentication.RedirectFromLoginPage(UserID, False)

@@ -2,7 +2,7 @@ Public Class DefaultTests
 
     Private Shared Async Function SignedIn() As Task(Of HttpClient)
         Dim client = NewClient()
-        Await client.GetAsync("login.aspx?UserID=user&Password=CHANGE_ME_PASSWORD")
+        Await client.GetAsync("login.aspx?UserID=user&Password=" & RightPassword)
         Return client
     End Function
 

@@ -1,6 +1,5 @@
 Public Class LoginTests
 
-    Private Const UserName As String = "user", RightPassword As String = "CHANGE_ME_PASSWORD"
     Private Shared ReadOnly LogFolder As String = FindSource()
     Private Shared ReadOnly LogPath As String = Path.Combine(LogFolder, "c:\hosting\webhost4life\member\demouser1\demowebapp\CYMasterWebAppLog.txt")
     Private Shared ReadOnly OldLogPath As String = Path.Combine(LogFolder, "c:\hosting\webhost4life\member\demouser1\demowebapp\CYMasterWebAppLog_old.txt")

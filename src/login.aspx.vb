@@ -46,26 +46,26 @@ Partial Class login
         Dim nIndex As Integer
         Dim IPArray() As String
         Dim strValue As String
-        Dim strName As String
+        Dim strIP As String
 
-        Dim BlockedIP As String
+        Dim AllowedIPs As String
 
-        BlockedIP = Label4.Text
+        AllowedIPs = Label4.Text
         Dim Args(2) As Object
 
 
-        If BlockedIP <> "" Then
+        If AllowedIPs <> "" Then
 
             'Create IP array from IP list
-            IPArray = BlockedIP.Split(";")
+            IPArray = AllowedIPs.Split(";")
 
         End If
 
-        strName = Request.ServerVariables("REMOTE_ADDR")
+        strIP = Request.ServerVariables("REMOTE_ADDR")
 
         'check if the IP list is blank
-        If BlockedIP = "" Then
-            Label3.Text = "User IP=" & strName & " is Blocked"
+        If AllowedIPs = "" Then
+            Label3.Text = "User IP=" & strIP & " is Blocked"
             Return True
         End If
 
@@ -73,15 +73,15 @@ Partial Class login
 
         For nIndex = 0 To UBound(IPArray)
 
-            If strName = IPArray(nIndex) Then
+            If strIP = IPArray(nIndex) Then
                 Return False
 
             End If
         Next
 
-        Log("User" & " " & "IP=" & strName & " " & "Is Blocked")
+        Log("User" & " " & "IP=" & strIP & " " & "Is Blocked")
 
-        Label3.Text = "User IP=" & strName & " is Blocked"
+        Label3.Text = "User IP=" & strIP & " is Blocked"
         Return True
     End Function
     Public Sub Log(ByVal TextValue As String)

@@ -23,7 +23,6 @@ Partial Class _Default
     Protected Sub Button1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button1.Click
 
         Dim regKey As Microsoft.Win32.RegistryKey
-        Dim rs As New Security.AccessControl.RegistrySecurity()
         regKey = Microsoft.Win32.Registry.LocalMachine.CreateSubKey("Software\Cypress", _
                  Microsoft.Win32.RegistryKeyPermissionCheck.Default)
         regKey.SetValue("CommissionedSiteID", txtSiteIDList.Text)

@@ -45,13 +45,11 @@ Partial Class login
     Public Function IsBlockedIP() As Boolean
         Dim nIndex As Integer
         Dim IPArray() As String
-        Dim strValue As String
         Dim strIP As String
 
         Dim AllowedIPs As String
 
         AllowedIPs = Label4.Text
-        Dim Args(2) As Object
 
 
         If AllowedIPs <> "" Then
@@ -86,8 +84,6 @@ Partial Class login
     End Function
     Public Sub Log(ByVal TextValue As String)
 
-        Dim myHelpdeskEmail As String
-        Dim emailList As String
         Dim log_path As String
         Dim log_path_old As String
         Dim objStreamWriter As StreamWriter

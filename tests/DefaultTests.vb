@@ -2,7 +2,7 @@ Public Class DefaultTests
 
     Private Shared Async Function SignedIn() As Task(Of HttpClient)
         Dim client = NewClient()
-        Await client.GetAsync("login.aspx?UserID=user&Password=" & RightPassword)
+        Await client.GetAsync(QueryStringSignIn & RightPassword)
         Return client
     End Function
 

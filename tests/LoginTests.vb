@@ -40,11 +40,11 @@ Public Class LoginTests
     <Fact>
     Public Async Function QueryStringSignInNeedsTheRightPair() As Task
         Using client = NewClient()
-            Dim response = Await client.GetAsync("login.aspx?UserID=user&Password=wrong")
+            Dim response = Await client.GetAsync(QueryStringSignIn & "wrong")
             Assert.Equal(HttpStatusCode.OK, response.StatusCode)
             Assert.False(Await IsSignedIn(client))
 
-            response = Await client.GetAsync("login.aspx?UserID=user&Password=" & RightPassword)
+            response = Await client.GetAsync(QueryStringSignIn & RightPassword)
             Assert.Equal("/default.aspx", response.Headers.Location.OriginalString)
             Assert.True(Await IsSignedIn(client))
         End Using
@@ -58,7 +58,7 @@ Public Class LoginTests
             Assert.Contains("User IP=127.0.0.2 is Blocked", html)
             Assert.False(Await IsSignedIn(client))
 
-            Dim response = Await client.GetAsync("login.aspx?UserID=user&Password=" & RightPassword)
+            Dim response = Await client.GetAsync(QueryStringSignIn & RightPassword)
             Assert.Contains("User IP=127.0.0.2 is Blocked", Await response.Content.ReadAsStringAsync())
             Assert.False(Await IsSignedIn(client))
         End Using
@@ -69,7 +69,7 @@ Public Class LoginTests
     Public Async Function LogPastFourMillionBytesMovesToOld() As Task
         File.WriteAllText(LogPath, New String("x"c, 4000001))
         Using client = NewClient("127.0.0.2")
-            Await client.GetAsync("login.aspx?UserID=user&Password=" & RightPassword)
+            Await client.GetAsync(QueryStringSignIn & RightPassword)
         End Using
         Assert.Equal(4000001, New FileInfo(OldLogPath).Length)
         Assert.Equal({Header, Refusal}, File.ReadAllLines(LogPath))

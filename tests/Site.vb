@@ -4,6 +4,8 @@ Public Module Site
     Public Const Root As String = "http://127.0.0.1:8080/"
     ' The user in src/web.config's forms credentials, which both sign-ins accept.
     Public Const UserName As String = "user", RightPassword As String = "CHANGE_ME_PASSWORD"
+    ' login.aspx's query-string sign-in for that user, waiting for its password.
+    Public Const QueryStringSignIn As String = "login.aspx?UserID=" & UserName & "&Password="
 
     ' A client that keeps its cookies and doesn't follow redirects, its socket bound to fromAddress.
     Public Function NewClient(Optional fromAddress As String = "127.0.0.1") As HttpClient
